@@ -185,7 +185,7 @@ Public Class main
 
         tmsg = idx.ToString
         t2msg = offset.ToString
-        t3msg = OLen.ToString
+        t3msg = (OLen + 1).ToString
         t4msg = ex1(type)
 
         lv.Items.Add(tmsg)

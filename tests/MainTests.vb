@@ -93,7 +93,7 @@ Public Class MainTests
         Assert.Equal(jpeg, IO.File.ReadAllBytes(file & "_1.jpg"))
         Assert.Equal(png, IO.File.ReadAllBytes(file & "_2.png"))
         Dim rows = Ctl(Of ListView)(f, "lv").Items.Cast(Of ListViewItem).Select(Function(r) String.Join(" ", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))
-        Assert.Equal({"1 40 " & (jpeg.Length - 1) & " JPEG", "2 126 " & (png.Length - 1) & " PNG"}, rows)
+        Assert.Equal({"1 40 " & New FileInfo(file & "_1.jpg").Length & " JPEG", "2 126 " & New FileInfo(file & "_2.png").Length & " PNG"}, rows)
         Assert.Contains("Found and saved 2 picture(s)", boxes)
     End Sub
 
