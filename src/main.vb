@@ -224,6 +224,12 @@ Public Class main
         MessageBox.Show(teks, "About...", MessageBoxButtons.OK, MessageBoxIcon.None)
     End Sub
 
+    Private Sub lv_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lv.DoubleClick
+        With lv.SelectedItems(0)
+            viewPic(.Text, .SubItems(1).Text, .SubItems(2).Text, .SubItems(3).Text)
+        End With
+    End Sub
+
     Public Sub viewPic(ByVal index As Integer, ByVal offset As Integer, ByVal len As Integer, ByVal type As String)
         MessageBox.Show("Index: " & index.ToString & cr & "Offset: " & offset.ToString & cr & "Lenght: " & _
                         len.ToString & cr & "Type: Preview is not released", info, MessageBoxButtons.OK, MessageBoxIcon.Information)

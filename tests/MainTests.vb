@@ -1,7 +1,14 @@
 Public Class MainTests
+    Implements IDisposable
 
     Private ReadOnly dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "obml2pic-tests")).FullName
     Private ReadOnly boxes As New List(Of String)
+    Private form As main
+
+    ' Closes the window a test opened, so that only the started program's main is open in the start test.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        form?.Dispose()
+    End Sub
 
     ' Runs act while a timer answers the modal dialogs it opens: a message box is recorded and
     ' closed, and the open-file dialog is given the path file.
@@ -32,9 +39,9 @@ Public Class MainTests
     End Function
 
     Private Function Open() As main
-        Dim f As New main
-        f.Show()
-        Return f
+        form = New main
+        form.Show()
+        Return form
     End Function
 
     ' Writes a file of the given bytes into the test folder and picks it with "...".
@@ -95,6 +102,16 @@ Public Class MainTests
         Dim rows = Ctl(Of ListView)(f, "lv").Items.Cast(Of ListViewItem).Select(Function(r) String.Join(" ", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))
         Assert.Equal({"1 40 " & New FileInfo(file & "_1.jpg").Length & " JPEG", "2 126 " & New FileInfo(file & "_2.png").Length & " PNG"}, rows)
         Assert.Contains("Found and saved 2 picture(s)", boxes)
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickOnRowShowsItsDetails()
+        Dim f As main = Open()
+        Grab(f)
+        Dim lv As ListView = Ctl(Of ListView)(f, "lv")
+        lv.Items(1).Selected = True
+        Answer(Sub() GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {EventArgs.Empty}))
+        Assert.Equal("Index: 2" & vbCr & "Offset: 126" & vbCr & "Lenght: " & png.Length & vbCr & "Type: Preview is not released", boxes.Last())
     End Sub
 
     <Fact>
