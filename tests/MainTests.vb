@@ -56,8 +56,11 @@ Public Class MainTests
     Private Shared ReadOnly jpeg As Byte() = New Byte() {&HFF, &HD8, &HFF, &HE1}.Concat(junk).Concat(New Byte() {&HFF, &HD9}).ToArray()
     Private Shared ReadOnly png As Byte() = New Byte() {&H89, &H50, &H4E, &H47}.Concat(junk).Concat(New Byte() {&H49, &H45, &H4E, &H44, &HAE, &H42, &H60, &H82}).ToArray()
 
-    Private Function Grab(ByVal f As main) As String
-        Dim file As String = Choose(f, "page.obml", junk.Concat(jpeg).Concat(junk).Concat(png).Concat(junk).ToArray())
+    Private Shared ReadOnly page As Byte() = junk.Concat(jpeg).Concat(junk).Concat(png).Concat(junk).ToArray()
+
+    ' Picks a file of the given bytes with "..." and presses "Grab pictures".
+    Private Function Grab(ByVal f As main, ByVal name As String, ByVal data As Byte()) As String
+        Dim file As String = Choose(f, name, data)
         Answer(Sub() Ctl(Of Button)(f, "grab").PerformClick())
         Return file
     End Function
@@ -96,7 +99,7 @@ Public Class MainTests
     <Fact>
     Public Sub GrabSavesEachPicture()
         Dim f As main = Open()
-        Dim file As String = Grab(f)
+        Dim file As String = Grab(f, "page.obml", page)
         Assert.Equal(jpeg, IO.File.ReadAllBytes(file & "_1.jpg"))
         Assert.Equal(png, IO.File.ReadAllBytes(file & "_2.png"))
         Dim rows = Ctl(Of ListView)(f, "lv").Items.Cast(Of ListViewItem).Select(Function(r) String.Join(" ", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))
@@ -107,7 +110,7 @@ Public Class MainTests
     <Fact>
     Public Sub DoubleClickOnRowShowsItsDetails()
         Dim f As main = Open()
-        Grab(f)
+        Grab(f, "page.obml", page)
         Dim lv As ListView = Ctl(Of ListView)(f, "lv")
         lv.Items(1).Selected = True
         Answer(Sub() GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(lv, {EventArgs.Empty}))
@@ -117,9 +120,8 @@ Public Class MainTests
     <Fact>
     Public Sub GrabWithoutPicturesSavesNothing()
         Dim f As main = Open()
-        Dim file As String = Choose(f, "none.obml", junk)
-        IO.File.Delete(file & "_1.jpg")
-        Answer(Sub() Ctl(Of Button)(f, "grab").PerformClick())
+        IO.File.Delete(Path.Combine(dir, "none.obml_1.jpg"))
+        Dim file As String = Grab(f, "none.obml", junk)
         Assert.Contains("Pictures is not found.", boxes)
         Assert.False(IO.File.Exists(file & "_1.jpg"))
     End Sub
