@@ -40,7 +40,9 @@ Public Class main
         If OpenDlg.ShowDialog = Windows.Forms.DialogResult.OK Then
             infile.Text = OpenDlg.FileName
             fname = OpenDlg.FileName
-            ILen = OpenDlg.OpenFile.Length
+            Using s As Stream = OpenDlg.OpenFile
+                ILen = s.Length
+            End Using
             If ILen < 10 Then
                 MessageBox.Show("Selected file is too small. Please select another file.", err, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 infile.Text = ""
@@ -71,7 +73,9 @@ Public Class main
         idx = 0
 
         IBuf = tbuf
-        OpenDlg.OpenFile.Read(IBuf, 0, ILen)
+        Using s As Stream = OpenDlg.OpenFile
+            s.Read(IBuf, 0, ILen)
+        End Using
 
         ' JPEG: FF-D8-FF-E0 or FF-D8-FF-E1
         '   FF-D9

@@ -89,6 +89,7 @@ Public Class MainTests
         Dim file As String = Choose(f, "ok.obml", junk)
         Assert.Equal(file, Ctl(Of TextBox)(f, "infile").Text)
         Assert.True(Ctl(Of Button)(f, "grab").Enabled)
+        IO.File.Open(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
 
         Choose(f, "tiny.obml", {1, 2, 3})
         Assert.Contains("Selected file is too small. Please select another file.", boxes)
@@ -105,6 +106,7 @@ Public Class MainTests
         Dim rows = Ctl(Of ListView)(f, "lv").Items.Cast(Of ListViewItem).Select(Function(r) String.Join(" ", r.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(s) s.Text)))
         Assert.Equal({"1 40 " & New FileInfo(file & "_1.jpg").Length & " JPEG", "2 126 " & New FileInfo(file & "_2.png").Length & " PNG"}, rows)
         Assert.Contains("Found and saved 2 picture(s)", boxes)
+        IO.File.Open(file, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
     End Sub
 
     <Fact>
