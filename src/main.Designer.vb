@@ -35,7 +35,7 @@ Partial Class main
         Me.c2 = New System.Windows.Forms.ColumnHeader()
         Me.c3 = New System.Windows.Forms.ColumnHeader()
         Me.c4 = New System.Windows.Forms.ColumnHeader()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.about = New System.Windows.Forms.Button()
         Me.gb1.SuspendLayout()
         Me.gb2.SuspendLayout()
         Me.SuspendLayout()
@@ -164,22 +164,22 @@ Partial Class main
         Me.c4.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.c4.Width = 68
         '
-        'Button1
+        'about
         '
-        Me.Button1.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
-        Me.Button1.Location = New System.Drawing.Point(141, 299)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(122, 23)
-        Me.Button1.TabIndex = 6
-        Me.Button1.Text = "&About"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.about.Font = New System.Drawing.Font("Arial", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
+        Me.about.Location = New System.Drawing.Point(141, 299)
+        Me.about.Name = "about"
+        Me.about.Size = New System.Drawing.Size(122, 23)
+        Me.about.TabIndex = 6
+        Me.about.Text = "&About"
+        Me.about.UseVisualStyleBackColor = True
         '
         'main
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(403, 334)
-        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.about)
         Me.Controls.Add(Me.gb2)
         Me.Controls.Add(Me.bexit)
         Me.Controls.Add(Me.grab)
@@ -211,5 +211,5 @@ Partial Class main
     Friend WithEvents c4 As System.Windows.Forms.ColumnHeader
     Friend WithEvents pb As System.Windows.Forms.ProgressBar
     Friend WithEvents cls As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents about As System.Windows.Forms.Button
 End Class

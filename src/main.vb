@@ -217,7 +217,7 @@ Public Class main
         infile.Text = ""
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub about_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles about.Click
         Dim teks As String
         teks = "Obml2pic beta - Picture grabber from MiniOpera pages" & cr
         teks &= "   Version " & My.Application.Info.Version.ToString & " - " & My.Application.Info.Copyright & cr & cr

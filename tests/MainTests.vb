@@ -140,7 +140,7 @@ Public Class MainTests
     <Fact>
     Public Sub AboutShowsVersionAndCopyright()
         Dim f As main = Open()
-        Answer(Sub() Ctl(Of Button)(f, "Button1").PerformClick())
+        Answer(Sub() Ctl(Of Button)(f, "about").PerformClick())
         Assert.Contains("Version 1.0.0.0 - Copyright © obml2pic authors", boxes.Single())
     End Sub
 
