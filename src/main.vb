@@ -16,7 +16,7 @@ Public Class main
     Private IBuf(1) As Byte
 
     ''' <summary>
-    ''' Index 0 of ext and ex1 is JPEG and 1 is PNG, matching the type argument of foundPIC.
+    ''' Index 0 of ext and typetext is JPEG and 1 is PNG, matching the type argument of foundPIC.
     ''' </summary>
     Private jpga() As Byte = {&HFF, &HD8, &HFF, &HE0}
     Private jpgb() As Byte = {&HFF, &HD8, &HFF, &HE1}
@@ -24,7 +24,7 @@ Public Class main
     Private jpge() As Byte = {&HFF, &HD9}
     Private pnge() As Byte = {&H49, &H45, &H4E, &H44, &HAE, &H42, &H60, &H82}
     Private ext() As String = {".jpg", ".png"}
-    Private ex1() As String = {"JPEG", "PNG"}
+    Private typetext() As String = {"JPEG", "PNG"}
 
     Public Sub New()
         MyBase.New()
@@ -130,8 +130,8 @@ Public Class main
         Dim tmsg, t2msg, t3msg, t4msg As String
         Dim tfname As String
         Dim Olenght As String
-        Dim tbuf As FileStream
-        Dim F() As Byte
+        Dim ofile As FileStream
+        Dim OBuf() As Byte
 
         Dim i As Integer
         ' The name is built before idx is raised, e.g. page.obml_3.png for the third image.
@@ -182,15 +182,15 @@ Public Class main
             End If
         End If
 
-        ' OLen is the index of the trailer's last byte counted from offset, so F holds OLen + 1
+        ' OLen is the index of the trailer's last byte counted from offset, so OBuf holds OLen + 1
         ' bytes. For a JPEG at 100 with FF D9 at 150, OLen ends at 51 and bytes 100 through 151
         ' are written.
-        ReDim F(OLen)
+        ReDim OBuf(OLen)
 
         tmsg = idx.ToString
         t2msg = offset.ToString
         t3msg = (OLen + 1).ToString
-        t4msg = ex1(type)
+        t4msg = typetext(type)
 
         lv.Items.Add(tmsg)
         ' idx - 1 is the row just added, because lv is cleared before each scan.
@@ -203,13 +203,13 @@ Public Class main
 
         ' Now we need coping buffer data - > file
         For i = 0 To OLen
-            F(i) = IBuf(offset + i)
+            OBuf(i) = IBuf(offset + i)
         Next i
 
         ' Creating filename and writting...
-        tbuf = File.Create(tfname, 1024)
-        tbuf.Write(F, 0, F.Length)
-        tbuf.Close()
+        ofile = File.Create(tfname, 1024)
+        ofile.Write(OBuf, 0, OBuf.Length)
+        ofile.Close()
 
     End Sub
 
