@@ -11,7 +11,6 @@ Public Class main
     Private fname As String
 
     Private n As Integer
-    Private m As Integer
     Private idx As Integer
     Private IBuf(1) As Byte
 
@@ -61,18 +60,14 @@ Public Class main
     End Sub
 
     Public Sub grab_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grab.Click
-        Dim tmsg As String
-        ' A VB upper bound of ILen gives ILen + 1 bytes, and Read fills only the first ILen.
-        Dim tbuf(ILen) As Byte
-
         lv.Items.Clear()
 
         n = 0
-        m = 0
         pb.Value = 0
         idx = 0
 
-        IBuf = tbuf
+        ' A VB upper bound of ILen gives ILen + 1 bytes, and Read fills only the first ILen.
+        ReDim IBuf(ILen)
         Using s As Stream = OpenDlg.OpenFile
             s.Read(IBuf, 0, ILen)
         End Using
@@ -104,14 +99,12 @@ Public Class main
         pb.Value += 1
 
         If idx > 0 Then
-            tmsg = "Found and saved " & idx.ToString & " picture(s)"
-            MessageBox.Show(tmsg, info, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show("Found and saved " & idx.ToString & " picture(s)", info, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Else
             MessageBox.Show("Pictures is not found.", info, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
 
         n = 0
-        m = 0
         idx = 0
 
     End Sub
@@ -127,9 +120,7 @@ Public Class main
 
         Dim bassign As Boolean
         Dim bend As Boolean
-        Dim tmsg, t2msg, t3msg, t4msg As String
         Dim tfname As String
-        Dim Olenght As String
         Dim ofile As FileStream
         Dim OBuf() As Byte
 
@@ -187,19 +178,12 @@ Public Class main
         ' are written.
         ReDim OBuf(OLen)
 
-        tmsg = idx.ToString
-        t2msg = offset.ToString
-        t3msg = (OLen + 1).ToString
-        t4msg = typetext(type)
-
-        lv.Items.Add(tmsg)
+        lv.Items.Add(idx.ToString)
         ' idx - 1 is the row just added, because lv is cleared before each scan.
-        lv.Items.Item(idx - 1).SubItems.Add(t2msg)
-        lv.Items.Item(idx - 1).SubItems.Add(t3msg)
-        lv.Items.Item(idx - 1).SubItems.Add(t4msg)
+        lv.Items.Item(idx - 1).SubItems.Add(offset.ToString)
+        lv.Items.Item(idx - 1).SubItems.Add((OLen + 1).ToString)
+        lv.Items.Item(idx - 1).SubItems.Add(typetext(type))
         lv.Update()
-
-        Olenght = ""
 
         ' Now we need coping buffer data - > file
         For i = 0 To OLen
